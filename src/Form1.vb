@@ -59,7 +59,7 @@ Public Class Form1
         End If
 
 
-        Dim url As String = "https://downloads.server.example/downloads/game/installer_zipped_files.zip"
+        Dim url As String = My.Settings.DownloadUrl
 
 
         Using folderDialog As New FolderBrowserDialog()

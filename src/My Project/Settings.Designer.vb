@@ -30,6 +30,15 @@ Namespace My
                 Me("SampPath") = Value
             End Set
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("https://downloads.server.example/downloads/game/installer_zipped_files.zip")>
+        Public ReadOnly Property DownloadUrl() As String
+            Get
+                Return CType(Me("DownloadUrl"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
