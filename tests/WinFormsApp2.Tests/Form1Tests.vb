@@ -17,7 +17,10 @@ Public Class Form1Tests
         Me.server = server
     End Sub
 
-    Private Function ShowForm1() As WinFormsApp2.Form1
+    ' Saves the client path as an earlier run would have, then opens the window as the program does.
+    Private Function ShowForm1(savedSampPath As String) As WinFormsApp2.Form1
+        settings.SampPath = savedSampPath
+        settings.Save()
         Dim form As New WinFormsApp2.Form1()
         form.Show()
         Return form
@@ -80,14 +83,12 @@ Public Class Form1Tests
     <Fact>
     Public Sub StartReadsIniciarOnlyWhileTheSavedClientExists()
         Dim exe As String = Path.GetTempFileName()
-        settings.SampPath = exe
-        settings.Save()
-        Using form = ShowForm1()
+        Using form = ShowForm1(exe)
             Assert.Equal("Iniciar", form.Button1.Text)
         End Using
 
         File.Delete(exe)
-        Using form = ShowForm1()
+        Using form = ShowForm1(exe)
             Assert.Equal("Instalar", form.Button1.Text)
         End Using
         Assert.Equal("", SavedSampPath())
@@ -99,9 +100,7 @@ Public Class Form1Tests
         Dim exe As String = Path.Combine(folder, "GTA San Andreas", "samp.exe")
         settings("DownloadUrl") = server.BaseUrl & "installer_zipped_files.zip"
         For Each installs In {1, 2}
-            settings.SampPath = ""
-            settings.Save()
-            Using form = ShowForm1()
+            Using form = ShowForm1("")
                 Assert.Equal({"Download e extração concluídos com sucesso!",
                               "SAMP foi instalado com sucesso e será aberto agora no servidor " & ServerAddress},
                              ClickButton1(form, folder))
@@ -115,9 +114,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub InstallErrorPathsSayWhatWentWrong()
         Dim folder As String = NewFolder()
-        settings.SampPath = ""
-        settings.Save()
-        Using form = ShowForm1()
+        Using form = ShowForm1("")
             settings("DownloadUrl") = server.BaseUrl & "installer_zipped_files.zip"
             Assert.Equal({"Nenhum diretório selecionado. O processo será cancelado."}, ClickButton1(form))
 
@@ -145,9 +142,7 @@ Public Class Form1Tests
         Dim folder As String = NewFolder()
         Dim exe As String = Path.Combine(folder, "samp.exe")
         File.Copy(Path.Combine(StubServer.Stubs, "samp/bin/Debug/net48/samp.exe"), exe)
-        settings.SampPath = exe
-        settings.Save()
-        Using form = ShowForm1()
+        Using form = ShowForm1(exe)
             Assert.Empty(ClickButton1(form))
             Assert.Equal({ServerAddress}, WaitForLog(folder, 1))
 
